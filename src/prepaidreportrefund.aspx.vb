@@ -251,9 +251,9 @@ Partial Class ReportPrepaid_PrepaidReportRefund
 
     Protected Sub cmdExportData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExportData.Click
         Dim strFilename As String = "OCEntReport" + System.DateTime.Now.ToString("yyyyMMdd_HHmmss", invc) + ".xls"
-        ' Both sides are uppercased, so the folder name is removed regardless of its case in the
-        ' path.
-        Dim strCSS As String = Replace(UCase(Path.GetDirectoryName(Request.ServerVariables("PATH_TRANSLATED"))), UCase("LinkOtherSystemReports"), "") & "StyleSheet\" & "admin.css"
+        ' A text comparison removes the folder name whatever its case, and keeps the case of the
+        ' rest of the path.
+        Dim strCSS As String = Replace(Path.GetDirectoryName(Request.ServerVariables("PATH_TRANSLATED")), "LinkOtherSystemReports", "", Compare:=CompareMethod.Text) & "StyleSheet\" & "admin.css"
         Dim strcharset As String = GetExportCharSetWhenExportToExcel()
         Util.ExportData(Session.Item("ReportResult"), strFilename, strCSS, strcharset, -1)
 
