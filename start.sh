@@ -10,7 +10,7 @@ for p in "$R"/*.pid; do [ -f "$p" ] && kill "$(cat "$p")" 2>/dev/null || true; d
 sleep 1; rm -rf "$R"; mkdir -p "$S"
 mariadb-install-db --user=root --datadir="$R/db" --auth-root-authentication-method=normal >/dev/null 2>&1
 mariadbd --user=root --datadir="$R/db" --socket="$R/db.sock" --port=13306 --bind-address=127.0.0.1 --pid-file="$R/db.pid" >"$R/db.log" 2>&1 &
-until mariadb -S "$R/db.sock" -u root -e 'SELECT 1' >/dev/null 2>&1; do sleep 1; done
+until mariadb -S "$R/db.sock" -u root -e 'SELECT 1' >/dev/null 2>&1; do kill -0 $! || { cat "$R/db.log"; exit 1; }; sleep 1; done
 mariadb -S "$R/db.sock" -u root -e "DROP USER IF EXISTS ''@'localhost', ''@'$(hostname)'; CREATE DATABASE backoffice;
   CREATE USER backoffice@'127.0.0.1' IDENTIFIED BY 'backoffice'; GRANT ALL ON backoffice.* TO backoffice@'127.0.0.1';"
 cat schema.sql "$@" | mariadb -S "$R/db.sock" -u root backoffice
