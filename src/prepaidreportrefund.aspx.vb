@@ -91,7 +91,6 @@ Partial Class ReportPrepaid_PrepaidReportRefund
         Dim strLanguageFile As String = "Language01.xml"
         Dim iSheet As Integer = 206
         If Session("LangID") Is Nothing Then Session.Item("LangID") = 1
-        Dim strFileName As String = "lang" + Session.Item("LangID").ToString
         dtLangData = POSBackOfficeReport.BackOfficeReport.GetLanguageDataTable(strLanguageFolder, strLanguageFile, iSheet, 1)
     End Sub
 
@@ -142,7 +141,6 @@ Partial Class ReportPrepaid_PrepaidReportRefund
         ' Cleared first, so an export after a failed run sends nothing stale.
         Session.Item("ReportResult") = ""
         Dim objReport As POSBackOfficeReport.BackOfficeReport
-        Dim strSelect As String
         Dim SelectedDate As DateTime, SelectedEndDate As DateTime
         Dim strDateString As String
         Dim dtmServerDate As DateTime
